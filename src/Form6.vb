@@ -124,8 +124,8 @@ Public Class Form6
 
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         MoverSerpiente()
-        VerificarColisionManzana()
         VerificarColisionCuerpo()
+        VerificarColisionManzana()
     End Sub
 
     Public Sub MoverSerpiente()
