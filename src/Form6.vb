@@ -217,6 +217,7 @@ Public Class Form6
 
 
         IniciarJuego()
+        Me.Focus()
 
 
         Timer1.Start()
