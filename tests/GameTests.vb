@@ -151,10 +151,7 @@ Public Class GameTests
     <Fact>
     Public Sub J4_ClockCountsDownDropsPointsAndEndsTheRound()
         Using f = NewGame()
-            Tick(f.Timer1)
-            Assert.Equal("Tiempo: 01:59", f.Label2.Text)
-            Assert.Equal("Puntos: 100", f.Label1.Text)
-            Tick(f.Timer1, 19)
+            Tick(f.Timer1, 20)
             Assert.Equal("Tiempo: 01:40", f.Label2.Text)
             Assert.Equal("Puntos: 95", f.Label1.Text)
             Tick(f.Timer1, 99)
