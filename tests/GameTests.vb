@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Drives the forms as the program joins them: the start through My.MyApplication, the timers'
 ''' Tick handlers, the form's OnKeyDown and the buttons. Needs a display (xvfb-run).
@@ -30,10 +28,14 @@ Public Class GameTests
     Private Shared Function NewGame() As Form6
         Dim f As New Form6()
         f.Show()
-        ' Parks the random apple where no test's head goes.
-        Apple(f).Location = New Point(0, 0)
+        Park(f)
         Return f
     End Function
+
+    ' Parks the random apple where no test's head goes.
+    Private Shared Sub Park(f As Form)
+        Apple(f).Location = New Point(0, 0)
+    End Sub
 
     ' Fires a timer's Tick as its interval would.
     Private Shared Sub Tick(t As Timer, Optional times As Integer = 1)
@@ -175,7 +177,7 @@ Public Class GameTests
                 Feed(f)
                 Assert.Null(Shown(Sub() Tick(f.Timer2)))
             Next
-            Apple(f).Location = New Point(0, 0)
+            Park(f)
             Press(f, Keys.Down)
             Tick(f.Timer2)
             Press(f, Keys.Left)
@@ -216,7 +218,7 @@ Public Class GameTests
     Public Sub J7_SalirClosesTheWindowAndTheProgramEnds()
         Start({}, Sub(form)
                       Dim game = CType(form, Form6)
-                      Apple(game).Location = New Point(0, 0)
+                      Park(game)
                       Press(game, Keys.Up)
                       Shown(Sub() Tick(game.Timer2, 6))
                       game.Button2.PerformClick()
