@@ -7,6 +7,8 @@ Public Class Form6
     Private puntos As Integer = 100
     Private tiempoRestante As Integer = 120 ' 2 minutos
     Private direccion As String = "DERECHA"
+    ' The direction of the last move, which a key may not reverse.
+    Private ultimaDireccion As String = "DERECHA"
     Private cabeza As PictureBox
     Private manzana As PictureBox
     ''' <summary>
@@ -40,6 +42,7 @@ Public Class Form6
         ' The head is also in cuerpo, so this removes it too.
         For Each parte In cuerpo
             Controls.Remove(parte)
+            parte.Dispose()
         Next
         cuerpo.Clear()
 
@@ -51,6 +54,7 @@ Public Class Form6
         puntos = 100
         tiempoRestante = 120
         direccion = "DERECHA"
+        ultimaDireccion = "DERECHA"
 
         cabeza = New PictureBox With {
             .Width = tamanoCuadro,
@@ -73,6 +77,7 @@ Public Class Form6
     Public Sub CrearManzana()
         If manzana IsNot Nothing Then
             Controls.Remove(manzana)
+            manzana.Dispose()
         End If
 
         Dim rnd As New Random()
@@ -146,6 +151,7 @@ Public Class Form6
             Case "DERECHA"
                 cabeza.Left += tamanoCuadro
         End Select
+        ultimaDireccion = direccion
 
         For i As Integer = 1 To cuerpo.Count - 1
             cuerpo(i).Location = posicionesAnteriores(i - 1)
@@ -200,14 +206,14 @@ Public Class Form6
     Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                ' A direct reversal is ignored, since it would put the head into the body.
-                If direccion <> "ABAJO" Then direccion = "ARRIBA"
+                ' A reversal of the last move is ignored, since it would put the head into the body.
+                If ultimaDireccion <> "ABAJO" Then direccion = "ARRIBA"
             Case Keys.Down
-                If direccion <> "ARRIBA" Then direccion = "ABAJO"
+                If ultimaDireccion <> "ARRIBA" Then direccion = "ABAJO"
             Case Keys.Left
-                If direccion <> "DERECHA" Then direccion = "IZQUIERDA"
+                If ultimaDireccion <> "DERECHA" Then direccion = "IZQUIERDA"
             Case Keys.Right
-                If direccion <> "IZQUIERDA" Then direccion = "DERECHA"
+                If ultimaDireccion <> "IZQUIERDA" Then direccion = "DERECHA"
         End Select
     End Sub
 

@@ -132,6 +132,18 @@ Public Class GameTests
                 Assert.Equal(New Point(s.Item2, s.Item3), Head(f).Location)
             Next
         End Using
+        ' Two presses within one move, a turn and then back, may not bring the head into the body.
+        Using f = NewGame()
+            For i As Integer = 1 To 2
+                Feed(f)
+                Tick(f.Timer2)
+            Next
+            Park(f)
+            Press(f, Keys.Up)
+            Press(f, Keys.Left)
+            Assert.Null(Shown(Sub() Tick(f.Timer2)))
+            Assert.Equal(New Point(140, 80), Head(f).Location)
+        End Using
     End Sub
 
     <Fact>
