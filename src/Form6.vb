@@ -17,7 +17,7 @@ Public Class Form6
     Private cuerpo As New List(Of PictureBox)
     Private tamanoCuadro As Integer = 20
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form6_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.DoubleBuffered = True
         ' Lets the form's KeyDown receive the arrow keys before the focused control.
         Me.KeyPreview = True
@@ -203,7 +203,7 @@ Public Class Form6
         Button2.Enabled = True
     End Sub
 
-    Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Form6_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 ' A reversal of the last move is ignored, since it would put the head into the body.
